@@ -23,7 +23,9 @@ Module Sio
             port.DiscardInBuffer()
             port.Write(msg & vbCrLf)
             Do
-                reply &= port.ReadExisting()
+                If port.BytesToRead > 0 Then
+                    reply &= port.ReadExisting()
+                End If
                 If reply.Contains(vbCrLf) Then
                     Return reply.Substring(0, reply.IndexOf(vbCrLf))
                 End If

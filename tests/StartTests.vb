@@ -40,4 +40,24 @@ Public Class StartTests
         Assert.Equal(My.Computer.Ports.SerialPortNames.Count, f.cmbCom.Items.Count)
         f.Close()
     End Sub
+
+    <Fact>
+    Public Sub ChosenPortIsKeptAtExitAndSelectedAtTheNextStart()
+        Using radio As New Radio("/dev/ttyUSB93", answering:=False)
+            Dim f = StartForm()
+            f.cmbCom.SelectedItem = radio.Port
+            ' The window manager deactivates the form when the user turns to another window.
+            GetType(Form).GetMethod("OnDeactivate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+            Assert.Equal(radio.Port, DPM60_win.My.Settings.comm)
+
+            GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnShutdown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(DPM60_win.My.Application, Nothing)
+            DPM60_win.My.Settings.comm = ""
+            DPM60_win.My.Settings.Reload()
+            Assert.Equal(radio.Port, DPM60_win.My.Settings.comm)
+            Dim nextStart = StartForm()
+            Assert.Equal(radio.Port, nextStart.cmbCom.SelectedItem)
+            nextStart.Close()
+            f.Close()
+        End Using
+    End Sub
 End Class

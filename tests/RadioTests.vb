@@ -15,41 +15,40 @@ Public Class RadioTests
         Return WithDialog(Sub() f.btRead.PerformClick())
     End Function
 
+    ''' <summary>Edits every part in one form, writes it, and reads it into a fresh form.</summary>
+    Private Sub WriteThenRead(radio As Radio, withNames As Boolean)
+        Dim a = StartOn(radio)
+        a.chkEnableNameEdit.Checked = withNames
+        EditEverything(a, withNames)
+        Dim edited = Snapshot(a, withNames)
+        Assert.Null(Write(a))
+
+        Dim b = StartOn(radio)
+        b.chkEnableNameEdit.Checked = withNames
+        Assert.Null(Read(b))
+        Assert.Equal(edited, Snapshot(b, withNames))
+        a.Close()
+        b.Close()
+    End Sub
+
     <Fact>
     Public Sub WrittenSettingsComeBackIntoAFreshForm()
         Using radio As New Radio("/dev/ttyUSB90")
-            Dim a = StartOn(radio)
-            EditEverything(a, False)
-            Dim edited = Snapshot(a, False)
-            Assert.Null(Write(a))
+            WriteThenRead(radio, False)
             Assert.Equal("0A00E703", radio.Memory(&H186, 4))
-
-            Dim b = StartOn(radio)
-            Assert.Null(Read(b))
-            Assert.Equal(edited, Snapshot(b, False))
-            a.Close()
-            b.Close()
         End Using
     End Sub
 
     <Fact>
     Public Sub NamesGoOutAndComeBackWithTheIdFlag()
         Using radio As New Radio("/dev/ttyUSB91")
-            Dim a = StartOn(radio)
-            a.chkEnableNameEdit.Checked = True
-            Assert.Null(Write(a))
+            Dim blank = StartOn(radio)
+            blank.chkEnableNameEdit.Checked = True
+            Assert.Null(Write(blank))
+            blank.Close()
             Assert.Equal("0000", radio.Memory(&H3FF0, 2))
-            EditEverything(a, True)
-            Dim edited = Snapshot(a, True)
-            Assert.Null(Write(a))
+            WriteThenRead(radio, True)
             Assert.Equal("A55A", radio.Memory(&H3FF0, 2))
-
-            Dim b = StartOn(radio)
-            b.chkEnableNameEdit.Checked = True
-            Assert.Null(Read(b))
-            Assert.Equal(edited, Snapshot(b, True))
-            a.Close()
-            b.Close()
         End Using
     End Sub
 

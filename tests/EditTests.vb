@@ -1,5 +1,3 @@
-Imports DPM60_win
-
 Public Class EditTests
     ''' <summary>Picks value from the drop-down list of a channel cell, as a user does.</summary>
     Private Sub Choose(f As Form1, column As Integer, row As Integer, value As String)

@@ -1,5 +1,3 @@
-Imports DPM60_win
-
 Public Class FileTests
     Private Function NewFile() As String
         Return IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".D5E")

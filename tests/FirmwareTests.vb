@@ -1,5 +1,3 @@
-Imports DPM60_win
-
 Public Class FirmwareTests
     Private Const Header As String = "S00600004844521B"
     Private Const Data As String = "S1130000285F245F2212226A000424290008237C2A"

@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports DPM60_win
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 

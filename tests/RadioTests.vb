@@ -1,5 +1,3 @@
-Imports DPM60_win
-
 Public Class RadioTests
     Private Function StartOn(radio As Radio) As Form1
         Dim f = StartForm()

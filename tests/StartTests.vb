@@ -1,5 +1,3 @@
-Imports DPM60_win
-
 Public Class StartTests
     <Fact>
     Public Sub LoadFillsTheFormFromTheDefaults()

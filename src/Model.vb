@@ -1,7 +1,3 @@
 Public Class Model
     Inherits Form
-
-    Public Sub New()
-        FormBorderStyle = FormBorderStyle.FixedDialog
-    End Sub
 End Class

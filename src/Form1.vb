@@ -750,16 +750,19 @@ Public Class Form1
                 txtSMS(i).Text = ExpandStringFrom2ByteCode(strSMS(i))
             Next
             strRx = SioSendData("AL~F0800M", 1000)
+            If strRx.Length <> 512 Then GoTo DISP_ERROR
             pbar.Value += 2
             pbar.Value -= 1
             ExpandScrCodeData(strRx)
             mState = SioSendData("AL~F0500M", 1000)
+            If mState.Length <> 512 Then GoTo DISP_ERROR
             pbar.Value += 2
             pbar.Value -= 1
             strRx = SioSendData("AL~F0600M", 1000)
+            If strRx.Length <> 512 Then GoTo DISP_ERROR
             pbar.Value += 2
             pbar.Value -= 1
-            ' 97 four-byte records take 388 bytes. The 0x900 M read is checked for 512 digits, so
+            ' 97 four-byte records take 388 bytes. The 0x500 M read is checked for 512 digits, so
             ' the 0x600 read continues where the 0x500 one ends.
             strUcScrPow = mState & strRx
             ExpandUcScrPow()
@@ -769,6 +772,7 @@ Public Class Form1
                     l = &H3800 + 16 * (k - 1)
                     msg = "AL~F" & l.ToString("X4") & "R"
                     strRx = SioSendData(msg, 500)
+                    If strRx.Length <> 128 Then GoTo DISP_ERROR
 
                     strRx = Mid(strRx, 1, 32)
                     dgv(cellPosi.name, k - 1).Value = ExpandStringFromAsciiOr2ByteCode(strRx)
@@ -778,10 +782,12 @@ Public Class Form1
                 Next
                 For i = 1 To 200
                     mState = SioSendData("AL~F" & MakeIDadr(&H1000, i - 1) & "R", 500)
+                    If mState.Length <> 128 Then GoTo DISP_ERROR
                     pbar.Value += 2
                     pbar.Value -= 1
 
                     strRx = SioSendData("AL~F" & MakeIDadr(&H3000, i - 1) & "R", 500)
+                    If strRx.Length <> 128 Then GoTo DISP_ERROR
                     pbar.Value += 2
                     pbar.Value -= 1
                     ' An ID name is 8 characters split in two halves: characters 1–4 come from the

@@ -62,4 +62,21 @@ Public Class RadioTests
             f.Close()
         End Using
     End Sub
+
+    <Theory>
+    <InlineData("AL~F0800M")>
+    <InlineData("AL~F0500M")>
+    <InlineData("AL~F0600M")>
+    <InlineData("AL~F3800R")>
+    <InlineData("AL~F1000R")>
+    <InlineData("AL~F3000R")>
+    Public Sub ABlockWithNoReplyShowsError(request As String)
+        Using radio As New Radio("/dev/ttyUSB93", unanswered:=request)
+            Dim f = StartOn(radio)
+            f.chkEnableNameEdit.Checked = True
+            Assert.Null(Write(f))
+            Assert.Contains("ERROR", Read(f))
+            f.Close()
+        End Using
+    End Sub
 End Class

@@ -632,7 +632,7 @@ Public Class Form1
     Private Sub btRead_Click(sender As Object, e As EventArgs) Handles btRead.Click
         ' Input stays disabled for the whole transfer and is restored at FINISHED on every path.
         SetControl(False)
-        BAUD_RATE = 38400
+        BAUD_RATE = BR_NML
 
         ' The "AL" handshake must answer "OK". Any other reply drops through to DISP_ERROR.
         SendAL()
@@ -720,7 +720,7 @@ Public Class Form1
             ' before the 0x500/0x600 reads below, or it would wipe what they load.
             ExpandSettings()
 
-            Dim i, j, k, l As Integer
+            Dim i, k, l As Integer
             Dim mState As String
             Dim msg As String
             strRx = SioSendData("AL~F0D80R", 1000)
@@ -814,7 +814,7 @@ FINISHED:
 
     Private Sub btWrite_Click(sender As Object, e As EventArgs) Handles btWrite.Click, WriteALLDataToolStripMenuItem.Click
         SetControl(False)
-        BAUD_RATE = 38400
+        BAUD_RATE = BR_NML
 
         SendAL()
         If String.IsNullOrEmpty(strRx) = True Then

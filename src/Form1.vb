@@ -495,9 +495,8 @@ Public Class Form1
         Next
     End Sub
     Private Sub RefreshControls()
-        Dim i, j, k, num As Integer, str, strPos As String
+        Dim i, j, k As Integer, str, strPos As String
 
-        num = dgv.RowCount
         ' Rows are rebuilt only when the count differs from 97, so repeated calls keep cell values
         ' and locks.
         If dgv.RowCount <> CH_351E_MAX Then
@@ -1102,7 +1101,6 @@ FINISHED:
         Next
     End Sub
     Private Sub ExpandSettingsSub(item As Integer, ofs As Integer)
-        Dim i As Integer
         Dim num As Integer
         Dim min As Integer
 
@@ -1115,7 +1113,6 @@ FINISHED:
         If num < min Then
             Return
         End If
-        i = cmbSettings(item).Items.Count
         cmbSettings(item).SelectedIndex = num - min
     End Sub
     Private Function MakeSettings() As String

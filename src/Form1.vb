@@ -1453,14 +1453,13 @@ FINISHED:
     Private Sub OpenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpenToolStripMenuItem.Click
         Dim data() As String
         Dim encoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("shift_jis")
-        Dim selectedFileName As String = ""
+        Dim strFileName As String = ""
 
-        selectedFileName = SelectOpenFile("D5E files(*.D5E)|*.D5E")
-        If String.IsNullOrEmpty(selectedFileName) = True Then
+        strFileName = SelectOpenFile("D5E files(*.D5E)|*.D5E")
+        If String.IsNullOrEmpty(strFileName) = True Then
             Exit Sub
         End If
 
-        Dim strFileName As String = selectedFileName
         Dim i, ch As Integer
         Try
             Dim csvData As String() = IO.File.ReadAllLines(strFileName, encoding)
@@ -1529,13 +1528,11 @@ FINISHED:
         Dim str As String, strTemp As String
         Dim encoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("shift_jis")
 
-        Dim selectedFileName As String = ""
-        selectedFileName = SelectSaveFile("D5E files(*.D5E)|*.D5E")
-        If String.IsNullOrEmpty(selectedFileName) = True Then
+        Dim strFileName As String = ""
+        strFileName = SelectSaveFile("D5E files(*.D5E)|*.D5E")
+        If String.IsNullOrEmpty(strFileName) = True Then
             Exit Sub
         End If
-
-        Dim strFileName As String = selectedFileName
 
         ' WriteAllText truncates an existing file, and every later line is appended.
         System.IO.File.WriteAllText(strFileName, "START:DP50EH" & vbCrLf, encoding)

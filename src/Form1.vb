@@ -1591,7 +1591,7 @@ FINISHED:
     End Sub
 
 
-    Private Sub GridCellEnter1(sender As Object, e As DataGridViewCellEventArgs) Handles dgv.CellEnter
+    Private Sub dgv_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles dgv.CellEnter
         If sender.Columns(e.ColumnIndex).Name = "pow" _
             OrElse sender.Columns(e.ColumnIndex).Name = "uc" _
             OrElse sender.Columns(e.ColumnIndex).Name = "scrCode" _
@@ -1688,7 +1688,7 @@ FINISHED:
         strRx = SioSendData("AL", 100)
     End Sub
 
-    Private Sub DataGridView1_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles dgv.EditingControlShowing
+    Private Sub dgv_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles dgv.EditingControlShowing
         If TypeOf e.Control Is ComboBox Then
             If txtDebug.Visible Then txtDebug.Text &= "S"
             Dim comboBox As ComboBox = (CType(e.Control, ComboBox))

@@ -501,7 +501,7 @@ Public Class Form1
         ' and locks.
         If dgv.RowCount <> CH_351E_MAX Then
             dgv.Rows.Clear()
-            For j = 1 To 97
+            For j = 1 To CH_351E_MAX
                 dgv.Rows.Add()
                 dgv.Rows(j - 1).HeaderCell.Value = strChNumber351E(j - 1)
             Next
@@ -767,7 +767,7 @@ Public Class Form1
             ExpandUcScrPow()
 
             If chkEnableNameEdit.Checked Then
-                For k = 1 To 97
+                For k = 1 To CH_351E_MAX
                     l = &H3800 + 16 * (k - 1)
                     msg = "AL~F" & l.ToString("X4") & "R"
                     strRx = SioSendData(msg, 500)
@@ -960,7 +960,7 @@ FINISHED:
                 pbar.Value -= 1
             Next
             If chkEnableNameEdit.Checked Then
-                For i = 1 To 97
+                For i = 1 To CH_351E_MAX
                     fromAdr = &H3800 + 16 * (i - 1)
                     ' The address is 0x3800 + 16 per channel, so channel 97 is at 0x3E00. An empty
                     ' cell gives all zeros.
@@ -1287,7 +1287,7 @@ FINISHED:
         Dim work As String
 
         work = strUcScrPow
-        For i = 1 To 97
+        For i = 1 To CH_351E_MAX
             str = Mid(work, 3, 2) & Mid(work, 1, 2)
             num = Val("&H" & str)
             If num < 0 Then
@@ -1340,7 +1340,7 @@ FINISHED:
         Dim j As Integer
         Dim str As String
         MakeUcScrPowData = ""
-        For i = 1 To 97
+        For i = 1 To CH_351E_MAX
             For j = 0 To strUC.Length - 1
                 If dgv(cellPosi.uc, i - 1).Value = strUC(j) Then
                     str = j.ToString("X4")
@@ -1471,7 +1471,7 @@ FINISHED:
                 ' outside 1–97 are skipped.
                 If (System.Text.RegularExpressions.Regex.IsMatch(data(0), "^CH_NAME_\d\d$")) Then
                     ch = Val(System.Text.RegularExpressions.Regex.Replace(data(0), "CH_NAME_", ""))
-                    If ch < 1 OrElse ch > 97 Then
+                    If ch < 1 OrElse ch > CH_351E_MAX Then
                     Else
                         dgv(cellPosi.name, ch - 1).Value = ExpandStringFromAsciiOr2ByteCode(data(1))
                     End If
@@ -1545,7 +1545,7 @@ FINISHED:
         For i = 0 To 3
             System.IO.File.AppendAllText(strFileName, "SMS" & i & ":" & Make2ByteCodeFromString(txtSMS(i).Text, 128) & vbCrLf, encoding)
         Next
-        For i = 1 To 97
+        For i = 1 To CH_351E_MAX
             System.IO.File.AppendAllText(strFileName, "CH_NAME_" & Format(i, "00") & ":" & MakeAsciiOr2ByteCodeFromString(dgv(cellPosi.name, i - 1).Value, 32) & vbCrLf, encoding)
         Next
         ' UC_SCR_POW is written after SETTINGS, SETTINGS22 and EXT_SETMODE. Loading applies lines
@@ -1619,7 +1619,7 @@ FINISHED:
         Dim first_item As String = e.Value
         For j = 0 To 2
             If dgv.CurrentCell.ColumnIndex = j Then
-                For i = 1 To 97
+                For i = 1 To CH_351E_MAX
                     dgv(j, i - 1).Value = first_item
                 Next
             End If

@@ -545,7 +545,7 @@ Public Class Form1
             strPos = "&H" & Mid(str, 2, 1)
             j = Val(strPos)
             strPos = "&H" & Mid(str, 1, 1)
-            k = Val("" & strPos)
+            k = Val(strPos)
             With lblSettings(i)
                 If (arSettingItemsList(i, DIM_POS_PUT_TYPE) And 128) = 0 Then
                     .Location = New System.Drawing.Point(20 + (.Size.Width + 10) * j, 15 + k * SETMODE_CONTROL_LAYOUT_PARAM + 5)
@@ -612,7 +612,7 @@ Public Class Form1
     Private Function MakeChAdr(baseAdr As Long, ch As Integer) As String
         ' The address is 32 bytes per channel, padded to four hex digits. For example, base &H1000
         ' with ch 2 gives "1040".
-        Dim str As String = Hex(Val(baseAdr + 32 * ch))
+        Dim str As String = Hex(baseAdr + 32 * ch)
         While str.Length < 4
             str = "0" & str
         End While
@@ -621,7 +621,7 @@ Public Class Form1
     End Function
     Private Function MakeIDadr(baseAdr As Long, id As Integer) As String
         ' The address is 8 bytes per ID. For example, base &H1000 with index 199 gives "1638".
-        Dim str As String = Hex(Val(baseAdr + 8 * id))
+        Dim str As String = Hex(baseAdr + 8 * id)
         While str.Length < 4
             str = "0" & str
         End While

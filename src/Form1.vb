@@ -218,9 +218,6 @@ Public Class Form1
         strPow(2) = "2W"
         strPow(3) = "5W"
 
-        For i = 1 To 512 - 1
-            strUC(i) = Format(i, "000")
-        Next
         For i = 0 To 9
             arLcdDualTimer(i) = CStr(i + 1) & "秒"
         Next
